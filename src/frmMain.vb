@@ -135,6 +135,13 @@ Partial Public Class frmMain
 
 #End Region
 
+    Private Sub frmMain_FormClosed(ByVal sender As Object, _
+           ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        ' Mono's NotifyIcon does not join components, so Dispose never reaches it, and its
+        ' finalizer then keeps the process from ending.
+        niTaskTray.Dispose()
+    End Sub
+
     Private Sub niTaskTray_DoubleClick(ByVal sender As System.Object, _
            ByVal e As System.EventArgs) Handles niTaskTray.DoubleClick
         tsmiSettings.PerformClick()

@@ -364,9 +364,8 @@ Public Class frmWallPaper
     End Sub
 
     ''' <summary>
-    ''' Returns True only when the 64-bit helper was also started. If IsWow64 returns zero, the
-    ''' result is False even though the 32-bit helper is running. A failed start stops any helper
-    ''' already started and shows an error box.
+    ''' Returns True once the 32-bit helper has started and, where IsWow64 is nonzero, the 64-bit
+    ''' one too. A failed start stops any helper already started and shows an error box.
     ''' </summary>
     Private Function StartSubApp() As Boolean
         Dim flag As Boolean = False
@@ -392,6 +391,7 @@ Public Class frmWallPaper
                 End Try
             Else
                 ' IsWow64=0なのでywsub64.exeを起動するひつようなし
+                flag = True
             End If
         Catch ex As Exception
             ExitSubApp()
