@@ -43,7 +43,11 @@ Module mdlCommon
                                                 System.IO.FileMode.Open, _
                                                 System.IO.FileAccess.Read)
                 'Imageオブジェクトを作成する
-                bmp = System.Drawing.Image.FromStream(fs)
+                ' GDI+ reads the stream as long as the image lives, so the image gets a copy of it in
+                ' memory that stays open after the file is closed.
+                Dim ms As New System.IO.MemoryStream()
+                fs.CopyTo(ms)
+                bmp = System.Drawing.Image.FromStream(ms)
                 fs.Close()
             End Using
         Catch ex As Exception
