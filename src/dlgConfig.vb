@@ -117,49 +117,49 @@ Public Class dlgConfig
         With itm
             ' These values are bit flags joined with Or, for example Ctrl+Alt = 2 Or 1 = 3 and
             ' Ctrl+Alt+Shift = 7.
-            .Value = &H2
+            .Value = MOD_CONTROL
             .Name = "Ctrl"
         End With
         arr.Add(itm)
         'Alt
         itm = New clsItemData
         With itm
-            .Value = &H1
+            .Value = MOD_ALT
             .Name = "Alt"
         End With
         arr.Add(itm)
         'Shift
         itm = New clsItemData
         With itm
-            .Value = &H4
+            .Value = MOD_SHIFT
             .Name = "Shift"
         End With
         arr.Add(itm)
         'Ctrl+Alt
         itm = New clsItemData
         With itm
-            .Value = &H2 Or &H1
+            .Value = MOD_CONTROL Or MOD_ALT
             .Name = "Ctrl+Alt"
         End With
         arr.Add(itm)
         'Ctrl+Shift
         itm = New clsItemData
         With itm
-            .Value = &H2 Or &H4
+            .Value = MOD_CONTROL Or MOD_SHIFT
             .Name = "Ctrl+Shift"
         End With
         arr.Add(itm)
         'Alt+Shift
         itm = New clsItemData
         With itm
-            .Value = &H1 Or &H4
+            .Value = MOD_ALT Or MOD_SHIFT
             .Name = "Alt+Shift"
         End With
         arr.Add(itm)
         'Ctrl+Alt+Shift
         itm = New clsItemData
         With itm
-            .Value = &H2 Or &H1 Or &H4
+            .Value = MOD_CONTROL Or MOD_ALT Or MOD_SHIFT
             .Name = "Ctrl+Alt+Shift"
         End With
         arr.Add(itm)
