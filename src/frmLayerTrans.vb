@@ -21,7 +21,7 @@ Public Class frmLayerTrans
                 End If
                 MyBase.Opacity = 1.0
             Else
-                MyBase.Opacity = CDbl(value / 100)
+                MyBase.Opacity = value / 100
             End If
         End Set
     End Property
